@@ -32,7 +32,7 @@ Public Class Form1
         MsgTitle = "のし印刷"
         strDirTmp = System.Reflection.Assembly.GetExecutingAssembly().Location
         ' PgPath keeps no trailing backslash, so later paths add "\" themselves.
-        Dim lc As Long = strDirTmp.LastIndexOf("\")
+        Dim lc As Long = strDirTmp.LastIndexOf(Path.DirectorySeparatorChar)
         PgPath = Strings.Left(strDirTmp, lc)
         Console.WriteLine(PgPath)
 
@@ -204,7 +204,7 @@ Public Class Form1
         Try
             Dim strDirTmp As String
             strDirTmp = System.Reflection.Assembly.GetExecutingAssembly().Location
-            Dim lc As Long = strDirTmp.LastIndexOf("\")
+            Dim lc As Long = strDirTmp.LastIndexOf(Path.DirectorySeparatorChar)
             NosiDatapath = Strings.Left(strDirTmp, lc) + "\nosi.dat"
 
             '2重起動チェック
