@@ -1,0 +1,13 @@
+Public Class StartTests
+    <Fact>
+    Public Sub RegisteredShopStartsAndStopsAtTheExpiryNotice()
+        SaveSetting("Rakuhonn", "License", "Shotenmei", "テスト書店")
+        SaveSetting("Rakuhonn", "License", "Jyusyo", "東京都")
+        Using dialogs As New Dialogs(), form As New Rnosi.Form1
+            form.Show()
+            Assert.Contains(dialogs.Messages, Function(m) m.Contains("使用期限を過ぎています"))
+            Assert.False(form.Visible)
+        End Using
+        Assert.Equal(ProgramFolder, Rnosi.Nosi_main.PgPath)
+    End Sub
+End Class
