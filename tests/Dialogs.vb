@@ -3,7 +3,7 @@ Imports System.Reflection
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>Watches for modal dialogs from a Windows Forms timer: each one's message is kept, then
-''' the handler (by default: close it) runs on it.</summary>
+''' the handler (by default: close it) runs on it from the dialog's own message loop.</summary>
 Friend Class Dialogs
     Implements IDisposable
     Public ReadOnly Messages As New List(Of String)
@@ -21,7 +21,7 @@ Friend Class Dialogs
             f.Tag = "seen"
             Dim text As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             Messages.Add(If(text Is Nothing, f.Text, CStr(text.GetValue(f))))
-            handler(f)
+            f.BeginInvoke(handler, f)
         Next
     End Sub
 
