@@ -7,6 +7,8 @@ Public Class StartTests
             form.Show()
             Assert.Contains(dialogs.Messages, Function(m) m.Contains("使用期限を過ぎています"))
             Assert.False(form.Visible)
+            ' Takes the quit message that Application.Exit posted, so that later dialogs open.
+            Application.DoEvents()
         End Using
         Assert.Equal(ProgramFolder, Rnosi.Nosi_main.PgPath)
     End Sub

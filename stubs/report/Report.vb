@@ -35,14 +35,6 @@ Namespace jp.co.systembase.report
         End Function
     End Class
 
-    Public Class ReportDataSource
-        Public ReadOnly Table As DataTable
-
-        Public Sub New(table As DataTable)
-            Me.Table = table
-        End Sub
-    End Class
-
     ''' <summary>One filled page: each element's data is its field's value in the row.</summary>
     Public Class ReportPage
         Public ReadOnly Row As DataRow
@@ -69,13 +61,13 @@ Namespace jp.co.systembase.report
 
     Public Class Report
         Public ReadOnly Design As ReportDesign
-        Private dataSource As ReportDataSource
+        Private dataSource As data.ReportDataSource
 
         Public Sub New(desc As Object)
             Design = New ReportDesign(desc)
         End Sub
 
-        Public Sub Fill(dataSource As ReportDataSource)
+        Public Sub Fill(dataSource As data.ReportDataSource)
             Me.dataSource = dataSource
         End Sub
 
@@ -86,6 +78,16 @@ Namespace jp.co.systembase.report
             Next
             Return pages
         End Function
+    End Class
+End Namespace
+
+Namespace jp.co.systembase.report.data
+    Public Class ReportDataSource
+        Public ReadOnly Table As DataTable
+
+        Public Sub New(table As DataTable)
+            Me.Table = table
+        End Sub
     End Class
 End Namespace
 
