@@ -12,6 +12,8 @@ Public Class MyFmPrintPreview
     End Sub
 
     Private Sub 印刷_Click(sender As Object, e As EventArgs) Handles 印刷.Click
+        ' Mono's preview leaves its own print controller on the document: print to the printer.
+        printer.PrintDocument.PrintController = New Printing.StandardPrintController
         printer.PrintDocument.Print()
     End Sub
 

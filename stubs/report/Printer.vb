@@ -42,7 +42,7 @@ Namespace jp.co.systembase.report.renderer.gdi
         Private Shared Sub DrawVertical(g As Graphics, region As component.Region, reportDesign As ReportDesign, design As ElementDesign, text As String)
             Dim name As String = Nothing
             Dim size As Single = RenderUtil.FontOf(reportDesign, design, name)
-            Using f As New Font(name, size, GraphicsUnit.Point)
+            Using f As New Font(name, size, GraphicsUnit.World)
                 For i As Integer = 0 To text.Length - 1
                     Dim w As Single = g.MeasureString(text(i), f, PointF.Empty, StringFormat.GenericTypographic).Width
                     g.DrawString(text(i), f, Brushes.Black, region.Left + (region.Width - w) / 2, region.Top + i * size, StringFormat.GenericTypographic)
