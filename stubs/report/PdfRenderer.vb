@@ -85,8 +85,12 @@ Namespace jp.co.systembase.report.renderer.pdf
             Dim f As New XFont(fontName, fontSize)
             Dim state As XGraphicsState = g.Save()
             g.TranslateTransform(region.Left, region.Top)
-            ' The matrix is PDF's (y upward); the page's y runs downward.
-            If TextMatrix IsNot Nothing Then g.MultiplyTransform(New XMatrix(TextMatrix(0), -TextMatrix(1), -TextMatrix(2), TextMatrix(3), 0, 0))
+            If TextMatrix IsNot Nothing Then
+                ' Turned about the box's centre; the matrix is PDF's (y upward), the page's y runs downward.
+                g.TranslateTransform(region.Width / 2, region.Height / 2)
+                g.MultiplyTransform(New XMatrix(TextMatrix(0), -TextMatrix(1), -TextMatrix(2), TextMatrix(3), 0, 0))
+                g.TranslateTransform(-region.Width / 2, -region.Height / 2)
+            End If
             For i As Integer = 0 To text.Length - 1
                 Dim w As Double = g.MeasureString(text(i), f).Width
                 g.DrawString(text(i), f, XBrushes.Black, (region.Width - w) / 2, i * fontSize, XStringFormats.TopLeft)
@@ -106,7 +110,7 @@ Namespace jp.co.systembase.report.renderer.pdf.elementrenderer
         Implements IElementRenderer
 
         Public Sub Render(renderer As PdfRenderer, reportDesign As ReportDesign, region As Region, design As ElementDesign, data As Object) Implements IElementRenderer.Render
-            renderer.Graphics.DrawRectangle(XPens.Black, region.Left, region.Top, region.Width, region.Bottom - region.Top)
+            renderer.Graphics.DrawRectangle(XPens.Black, region.Left, region.Top, region.Width, region.Height)
         End Sub
     End Class
 End Namespace

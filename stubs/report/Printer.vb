@@ -25,7 +25,7 @@ Namespace jp.co.systembase.report.renderer.gdi
             Dim page As ReportPage = Pages(pageIndex)
             For Each design As ElementDesign In Pages.Design.Elements
                 Dim region As component.Region = ReportDesign.RegionOf(design)
-                If Not design.IsNull("rect") Then g.DrawRectangle(Pens.Black, region.Left, region.Top, region.Width, region.Bottom - region.Top)
+                If Not design.IsNull("rect") Then g.DrawRectangle(Pens.Black, region.Left, region.Top, region.Width, region.Height)
                 Dim text As String = If(CStr(design.Get("type")) = "field", RenderUtil.Format(Pages.Design, design.Child("formatter"), page.GetData(design)), CStr(design.Get("text")))
                 If text Is Nothing Then Continue For
                 If Not design.IsNull("margin") Then

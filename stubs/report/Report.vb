@@ -110,6 +110,12 @@ Namespace jp.co.systembase.report.component
                 Return Right - Left
             End Get
         End Property
+
+        Public ReadOnly Property Height As Single
+            Get
+                Return Bottom - Top
+            End Get
+        End Property
     End Class
 
     ''' <summary>One object of the design: its keys are read with Get, IsNull and Child.</summary>
