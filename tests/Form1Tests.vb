@@ -52,6 +52,10 @@ Public Class Form1Tests
         Using fm As New Rnosi.Touroku
             Assert.Throws(Of TargetInvocationException)(Sub() Raise(fm, "OnHelpButtonClicked", New CancelEventArgs))
         End Using
+        ' When the web check answered, the guide is opened from the site even with no file here.
+        Rnosi.Nosi_main.PgPath = emptyFolder
+        Rnosi.Nosi_main.IsWebHelp = True
+        Assert.Throws(Of TargetInvocationException)(Sub() Raise(form.Htmlhelp, "OnClick", EventArgs.Empty))
     End Sub
 
     <Fact>

@@ -11,5 +11,7 @@ Public Class StartTests
             Application.DoEvents()
         End Using
         Assert.Equal(ProgramFolder, Rnosi.Nosi_main.PgPath)
+        ' The web stand-in answered the check, so help goes to the site.
+        Assert.True(Rnosi.Nosi_main.IsWebHelp)
     End Sub
 End Class
