@@ -23,7 +23,11 @@ if ! lpstat -r 2>/dev/null | grep -q "is running"; then
 fi
 lpadmin -p PDF -E -v cups-pdf:/ -P /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd && lpoptions -d PDF >/dev/null
 { cat /etc/hosts; echo "127.0.0.1 ftp.files.example www.vendor-site.example"; } >"$tmp/hosts"
-sleep 1
+# Waits (10 s at most) until both servers take connections.
+/usr/bin/python3 -c 'import socket, time
+for i in range(50):
+    try: [socket.create_connection(("127.0.0.1", p)).close() for p in (21, 80)]; break
+    except OSError: time.sleep(0.2)'
 unshare -m sh -c 'mount --bind "$0" /etc/hosts && exec "$@"' "$tmp/hosts" "$@"
 rc=$?
 kill $pids 2>/dev/null

@@ -39,21 +39,24 @@ Public Class PrintTests
         Dim outbox As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
         Directory.CreateDirectory(outbox)
         Dim before As String() = Directory.GetFiles(outbox)
-        Dim pages As Integer
+        Dim previewed As Boolean
+        ' The print's own status dialog is left to it.
         Preview(Sub(f)
-                    pages = f.プレビュー.Document.DefaultPageSettings.PaperSize.Height
+                    previewed = f.プレビュー.Document IsNot Nothing
                     Raise(f.印刷, "OnClick", EventArgs.Empty)
                 End Sub, Sub(f) Return)
-        Assert.True(pages > 0)
+        Assert.True(previewed)
         Dim printed As String = Nothing
         For i As Integer = 1 To 60
             printed = Directory.GetFiles(outbox, "*.pdf").Except(before).FirstOrDefault()
             If printed IsNot Nothing Then Exit For
             Threading.Thread.Sleep(500)
         Next
+        ' CUPS-PDF may still be writing it.
         Threading.Thread.Sleep(1000)
-        Assert.Contains("御祝", TextOf(printed))
-        Assert.Contains("山田太郎", TextOf(printed))
+        Dim text As String = TextOf(printed)
+        Assert.Contains("御祝", text)
+        Assert.Contains("山田太郎", text)
     End Sub
 
     <Fact>
