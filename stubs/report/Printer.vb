@@ -24,15 +24,8 @@ Namespace jp.co.systembase.report.renderer.gdi
             g.PageUnit = GraphicsUnit.Point
             Dim page As ReportPage = Pages(pageIndex)
             For Each design As ElementDesign In Pages.Design.Elements
-                Dim region As component.Region = ReportDesign.RegionOf(design)
-                If Not design.IsNull("rect") Then g.DrawRectangle(Pens.Black, region.Left, region.Top, region.Width, region.Height)
-                Dim text As String = If(CStr(design.Get("type")) = "field", RenderUtil.Format(Pages.Design, design.Child("formatter"), page.GetData(design)), CStr(design.Get("text")))
-                If text Is Nothing Then Continue For
-                If Not design.IsNull("margin") Then
-                    Dim m As ElementDesign = design.Child("margin")
-                    region = New component.Region(region, CSng(m.Get("left")), CSng(m.Get("top")), CSng(m.Get("right")), CSng(m.Get("bottom")))
-                End If
-                DrawVertical(g, region, Pages.Design, design, text)
+                Dim text As String = RenderUtil.Format(Pages.Design, design.Child("formatter"), page.GetData(design))
+                If text IsNot Nothing Then DrawVertical(g, ReportDesign.RegionOf(design), Pages.Design, design, text)
             Next
             pageIndex += 1
             e.HasMorePages = pageIndex < Pages.Count

@@ -143,11 +143,9 @@ End Namespace
 
 Namespace jp.co.systembase.report.renderer
     Public Class RenderUtil
-        ''' <summary>The data as text, through the formatter's "format" where it has one; Nothing for no data.</summary>
+        ''' <summary>The data as text; Nothing for no data.</summary>
         Public Shared Function Format(reportDesign As ReportDesign, formatterDesign As component.ElementDesign, data As Object) As String
-            If data Is Nothing Then Return Nothing
-            If formatterDesign.IsNull("format") Then Return data.ToString()
-            Return Microsoft.VisualBasic.Format(data, CStr(formatterDesign.Get("format")))
+            Return data?.ToString()
         End Function
 
         ''' <summary>The font that an element's "font" names, else the report's.</summary>
