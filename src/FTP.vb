@@ -118,6 +118,8 @@ Err_:
 
         Return ""
 Err_:
+        If k IsNot Nothing Then k.Close()
+        If request IsNot Nothing Then request.Abort()
         FtpUp = "Err"
 
     End Function

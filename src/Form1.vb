@@ -168,6 +168,8 @@ Public Class Form1
         g2.Dispose()
 
         'PictureBoxに表示する
+        If P上段.Image IsNot Nothing Then P上段.Image.Dispose()
+        If P下段.Image IsNot Nothing Then P下段.Image.Dispose()
         P上段.Image = bmp1
         P下段.Image = bmp2
     End Sub
@@ -180,8 +182,7 @@ Public Class Form1
 
     Private Sub 印刷_Click(sender As Object, e As EventArgs) Handles 印刷.Click
 
-        ' This relative path resolves against the working directory, not PgPath.
-        Dim report As Report = New Report(Json.Read("report\nosi.rrpt"))
+        Dim report As Report = New Report(Json.Read(PgPath + "\report\nosi.rrpt"))
 
         report.Fill(New ReportDataSource(getDataTable()))
 
@@ -210,6 +211,7 @@ Public Class Form1
             '2重起動チェック
             If Process.GetProcessesByName(Process.GetCurrentProcess().ProcessName).Length > 1 Then
                 MessageBox.Show("多重起動はできません。")
+                RemoveHandler Me.FormClosing, AddressOf Form1_FormClosing
                 Me.Close()
                 Exit Sub
             End If
@@ -279,7 +281,7 @@ Public Class Form1
     Private Sub Form1_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Dim enc As Encoding = System.Text.Encoding.GetEncoding("shift_jis")
 
-        IO.File.WriteAllLines(NosiDatapath, 上段.Lines, enc)
+        IO.File.WriteAllLines(NosiDatapath, {上段.Text}, enc)
 
         IO.File.AppendAllText(NosiDatapath, 下段.Text, enc)
     End Sub

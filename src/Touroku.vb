@@ -19,6 +19,7 @@ Public Class Touroku
             MsgBox("住所を入力してください", MsgBoxStyle.Information, Nosi_main.MsgTitle)
             e.Cancel = True
         End If
+        If e.Cancel Then Exit Sub
         Nosi_main.Shotenmei = tenmei.Text
         Nosi_main.Jyusyo = Address.Text
         ' Stored in the current user's registry settings under Rakuhonn\License.

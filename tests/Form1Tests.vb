@@ -34,8 +34,11 @@ Public Class Form1Tests
     Public Sub ClosingWritesBothLinesInShiftJis()
         Dim saved As String = Path.Combine(emptyFolder, "nosi.dat")
         SetField(form, "NosiDatapath", saved)
-        form.上段.Text = "御祝"
+        ' An empty upper box still takes the first line.
         form.下段.Text = "山田太郎"
+        Raise(form, "OnFormClosing", New FormClosingEventArgs(CloseReason.UserClosing, False))
+        Assert.Equal({"", "山田太郎"}, File.ReadAllLines(saved, Text.Encoding.GetEncoding("shift_jis")))
+        form.上段.Text = "御祝"
         Assert.NotEqual(IntPtr.Zero, form.Handle)
         Raise(form.閉じる, "OnClick", EventArgs.Empty)
         Assert.Equal({"御祝", "山田太郎"}, File.ReadAllLines(saved, Text.Encoding.GetEncoding("shift_jis")))

@@ -7,7 +7,7 @@ Public Class PrintTests
     Private ReadOnly form As New Rnosi.Form1
 
     Public Sub New()
-        Environment.CurrentDirectory = ProgramFolder
+        Rnosi.Nosi_main.PgPath = ProgramFolder
         form.上段.Text = "御祝"
         form.下段.Text = "山田太郎"
     End Sub
