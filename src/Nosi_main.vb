@@ -213,7 +213,6 @@ Public Class PdfFieldRenderer
         If design.IsNull("rect") = False Then renderer.Setting.GetElementRenderer("rect").Render(renderer, reportDesign, region, design.Child("rect"), Nothing)
 
         ' テキストを出力
-        design.Child("formatter")
         Dim str As String = RenderUtil.Format(reportDesign, design.Child("formatter"), data)
         ' The rectangle is already drawn even when there is no text.
         If str Is Nothing Then Exit Sub
