@@ -133,8 +133,8 @@ Err_:
             Kill(strFileName)
         End If
         Dim sr As New System.IO.StreamWriter(strFileName, True, System.Text.Encoding.GetEncoding("shift_jis"))
-        sr.WriteLine("プログラム名 = のし印刷")
-        sr.WriteLine("Ver= 10.218")
+        sr.WriteLine("プログラム名 = " & PgName)
+        sr.WriteLine("Ver= " & VerNo)
         sr.WriteLine("ユーザーID= " & RakuUserID)
         sr.WriteLine("UserName = " & System.Environment.UserName)
         sr.WriteLine("ComputerName= " & System.Environment.MachineName)

@@ -29,7 +29,7 @@ Public Class Form1
         Dim strDirTmp As String
 
         Dim t As String
-        MsgTitle = "のし印刷"
+        MsgTitle = PgName
         strDirTmp = System.Reflection.Assembly.GetExecutingAssembly().Location
         ' PgPath keeps no trailing backslash, so later paths add "\" themselves.
         Dim lc As Long = strDirTmp.LastIndexOf(Path.DirectorySeparatorChar)
@@ -69,8 +69,8 @@ Public Class Form1
             End If
         End If
         ' A missing or non-numeric stored version counts as 10.001, so any stored value other than
-        ' 10.218 calls PcUserWriteGo.
-        If (Val(t) <> Val("10.218")) Then
+        ' VerNo calls PcUserWriteGo.
+        If (Val(t) <> Val(VerNo)) Then
             Call PcUserWriteGo()
         End If
 
@@ -118,7 +118,7 @@ Public Class Form1
             MsgBox(s, vbInformation, MsgTitle)
         End If
 
-        LabelVer.Text = "Version : " + "10.218"
+        LabelVer.Text = "Version : " + VerNo
         LabelKigen.Text = "使用期限 : " + VersionKigen.ToString("yyyy/M/d")
 
         'ホームページ
