@@ -148,7 +148,7 @@ Err_:
     Public Function PcUserWriteGo() As Boolean
         On Error GoTo Err_
         Dim strUpFile As String
-        Dim SeereNo As String
+        Dim SerialNo As String
 
         If FtpOk() = False Then
             SaveSetting("Rakuhonn", "License", "FtpLog", "0")
@@ -156,17 +156,17 @@ Err_:
         End If
         RakuposKey = GetsettingZN("POS_Key", "XXXX")
 
-        SeereNo = GetSetting("Rakuhonn", "License", "SerialNumber", "")
-        If SeereNo = "" Then
-            SeereNo = GetSetting("Rakuhon", "License", "SerialNumber", "")
-            If SeereNo <> "" Then
-                SaveSetting("Rakuhonn", "License", "SerialNumber", SeereNo)
+        SerialNo = GetSetting("Rakuhonn", "License", "SerialNumber", "")
+        If SerialNo = "" Then
+            SerialNo = GetSetting("Rakuhon", "License", "SerialNumber", "")
+            If SerialNo <> "" Then
+                SaveSetting("Rakuhonn", "License", "SerialNumber", SerialNo)
             End If
         End If
-        If SeereNo = "" Then
+        If SerialNo = "" Then
             RakuUserID = 0
         Else
-            RakuUserID = CInt(Right(SeereNo, 4))
+            RakuUserID = CInt(Right(SerialNo, 4))
         End If
         strUpFile = "XB" & String.Format("{0:0000}", RakuUserID) & RakuposKey & DateTime.Now.ToString("yyyyMMddhhmm") & ".txt"
 
@@ -213,7 +213,7 @@ Err_:
     End Sub
 
 
-    Public Function GetsettingZN(strKey As String, strDefort As String) As String
+    Public Function GetsettingZN(strKey As String, strDefault As String) As String
         Dim strF As String
         strF = GetSetting("Rakuhonn", "License", strKey, "")
         If strF = "" Then
@@ -221,11 +221,11 @@ Err_:
             If strF <> "" Then
                 SaveSetting("Rakuhonn", "License", strKey, strF)
                 Return strF
-            ElseIf strDefort <> "" Then
-                SaveSetting("Rakuhonn", "License", strKey, strDefort)
-                Return strDefort
+            ElseIf strDefault <> "" Then
+                SaveSetting("Rakuhonn", "License", strKey, strDefault)
+                Return strDefault
             Else
-                Return strDefort
+                Return strDefault
             End If
         Else
             Return strF

@@ -194,8 +194,8 @@ Public Class Form1
         End If
 
         Dim printer As Printer = New Printer(pages)
-        Dim m_fmPreview As MyFmPrintPreview = New MyFmPrintPreview(printer)
-        m_fmPreview.ShowDialog()
+        Dim fmPreview As MyFmPrintPreview = New MyFmPrintPreview(printer)
+        fmPreview.ShowDialog()
 
     End Sub
 
